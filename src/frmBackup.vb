@@ -633,6 +633,8 @@ Ende:
     End Sub
 
     Private Sub dgvDir_UserAddedRow(sender As Object, e As DataGridViewRowEventArgs) Handles dgvDir.UserAddedRow
+        ' Mono raises this when the current cell moves into the new row, with e.Row that row itself.
+        If dgvDir.CurrentCellAddress.Y = e.Row.Index Then Exit Sub
         Try
             ' e.Row is the fresh placeholder, so e.Row.Index - 1 is the row the user just started.
             ' With no row two above, the index access throws and the catch removes that started
