@@ -209,7 +209,8 @@ EntryNotFound:
             FolderBrowserDialog1.SelectedPath = sDummy
             FolderBrowserDialog1.Description = "Ziellaufwerk und Startordner ändern"
             If FolderBrowserDialog1.ShowDialog = DialogResult.OK Then
-                dfZielLaufwerk.Text = FolderBrowserDialog1.SelectedPath
+                ' Mono puts its working directory before the drive ("/home/x/e:\/Sich"); Windows gives "E:\Sich".
+                dfZielLaufwerk.Text = FolderBrowserDialog1.SelectedPath.Substring(Math.Max(0, FolderBrowserDialog1.SelectedPath.IndexOf(":\") - 1))
             End If
         End If
     End Sub
@@ -712,7 +713,7 @@ Ende:
         FolderBrowserDialog1.RootFolder = Environment.SpecialFolder.MyComputer
         If FolderBrowserDialog1.ShowDialog() = DialogResult.OK Then
             ' The source always ends in "\".
-            dgvDir(1, nRowIndex).Value = FolderBrowserDialog1.SelectedPath & "\"
+            dgvDir(1, nRowIndex).Value = FolderBrowserDialog1.SelectedPath.Substring(Math.Max(0, FolderBrowserDialog1.SelectedPath.IndexOf(":\") - 1)) & "\"
             dgvDir(0, nRowIndex).Value = True
             sSelectedPathQuelle = FolderBrowserDialog1.SelectedPath
             ' The target must end in "\" because file paths are appended to it in Backup_Execute.
