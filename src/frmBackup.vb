@@ -712,8 +712,10 @@ Ende:
         FolderBrowserDialog1.Description = "Quellordner neu / ändern"
         FolderBrowserDialog1.RootFolder = Environment.SpecialFolder.MyComputer
         If FolderBrowserDialog1.ShowDialog() = DialogResult.OK Then
-            ' The source always ends in "\".
-            dgvDir(1, nRowIndex).Value = FolderBrowserDialog1.SelectedPath.Substring(Math.Max(0, FolderBrowserDialog1.SelectedPath.IndexOf(":\") - 1)) & "\"
+            ' The source always ends in "\". Mono puts its working directory before the drive
+            ' ("/home/x/d:\/Daten"); Windows gives "D:\Daten".
+            Dim sQuelle As String = FolderBrowserDialog1.SelectedPath.Substring(Math.Max(0, FolderBrowserDialog1.SelectedPath.IndexOf(":\") - 1)) & "\"
+            dgvDir(1, nRowIndex).Value = sQuelle
             dgvDir(0, nRowIndex).Value = True
             sSelectedPathQuelle = FolderBrowserDialog1.SelectedPath
             ' The target must end in "\" because file paths are appended to it in Backup_Execute.
@@ -727,6 +729,8 @@ Ende:
                 dgvDir.Rows(dgvDir.RowCount - 1).Cells(3).Value = ""
             End If
             Dim ReplacementRow As Object() = {dgvDir.Rows(dgvDir.RowCount - 1).Cells(0).Value, dgvDir.Rows(dgvDir.RowCount - 1).Cells(1).Value, dgvDir.Rows(dgvDir.RowCount - 1).Cells(2).Value, dgvDir.Rows(dgvDir.RowCount - 1).Cells(3).Value, dgvDir.Rows(dgvDir.RowCount - 1).Cells(4).Value}
+            ' Mono reads the cells of the new row as empty; when it is the clicked row, they hold what was written above.
+            If dgvDir.Rows(nRowIndex).IsNewRow Then ReplacementRow = {True, sQuelle, dfZielLaufwerk.Text, "", Nothing}
             Dim EmptyRow As Object() = {False, Nothing, Nothing, Nothing, Nothing}
             Me.dgvDir.Rows.Add(EmptyRow)
 

@@ -90,7 +90,7 @@ Public MustInherit Class FormTest
         f.Controls.OfType(Of Button).First(Function(b) b.Text = sButton).PerformClick()
     End Sub
 
-    ''' <summary>Opens the drive of Folder in the dialog's tree, then each folder below it.</summary>
+    ''' <summary>Opens My Computer in the dialog's tree, the drive of Folder, then each folder below it.</summary>
     Private Sub PickFolder(ByVal f As Form)
         If Folder = "" Then
             Press(f, "Cancel")
@@ -98,7 +98,9 @@ Public MustInherit Class FormTest
         End If
         Dim tree = f.Controls.OfType(Of TreeView).First()
         Dim sTeile = Folder.Split({"\"c}, StringSplitOptions.RemoveEmptyEntries)
-        Dim node = tree.Nodes(0).Nodes.Cast(Of TreeNode).First(Function(n) String.Equals(CStr(n.Tag), sTeile(0) & "\", StringComparison.OrdinalIgnoreCase))
+        Dim computer = tree.Nodes.Cast(Of TreeNode).SelectMany(Function(n) {n}.Concat(n.Nodes.Cast(Of TreeNode))).First(Function(n) CStr(n.Tag) = "MyComputer://")
+        computer.Expand()
+        Dim node = computer.Nodes.Cast(Of TreeNode).First(Function(n) String.Equals(CStr(n.Tag), sTeile(0) & "\", StringComparison.OrdinalIgnoreCase))
         For Each sTeil In sTeile.Skip(1)
             node.Expand()
             node = node.Nodes.Cast(Of TreeNode).First(Function(n) n.Text = sTeil)
