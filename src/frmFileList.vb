@@ -39,7 +39,8 @@ Public Class frmFileList
                     strFileType = strExtension & " - Datei"
                     myFile = New FileInfo(file)
                 End Try
-                Dim row As Object() = New Object() {icoFile, Path.GetFileName(file), strFileType, IO.Directory.GetLastWriteTime(file), myFile.Attributes.ToString()}
+                ' Mono's image cells show an Image but fail on an Icon.
+                Dim row As Object() = New Object() {icoFile?.ToBitmap, Path.GetFileName(file), strFileType, IO.Directory.GetLastWriteTime(file), myFile.Attributes.ToString()}
                 dgvFiles.Rows.Add(row)
             Next
             dgvFiles.CurrentCell = Nothing
@@ -91,6 +92,8 @@ Public Class frmFileList
                     ' cutting them leaves the listed directory; "Dateiliste für C:\Daten" plus
                     ' "a.txt" opens "C:\Daten\a.txt". Changing that title breaks this path.
                     Dim sFile As String = Me.Text.Substring(15) & "\" & sFileListDir
+                    ' Mono here does not hand a document to the desktop's program for it; xdg-open does.
+                    If Environment.OSVersion.Platform = PlatformID.Unix Then Process.Start("xdg-open", """" & sFile & """") : Exit Sub
                     Process.Start(sFile)
                 End If
             End If

@@ -55,6 +55,16 @@ Public MustInherit Class FormTest
         Return File.ReadAllText(Path.Combine(Dir, "Backup.ini"))
     End Function
 
+    ''' <summary>The first line of a file that a program started by the test writes in Dir.</summary>
+    Protected Function WaitForLine(ByVal sName As String) As String
+        Dim sFile = Path.Combine(Dir, sName)
+        For i = 1 To 100
+            If File.Exists(sFile) AndAlso File.ReadAllText(sFile) <> "" Then Return File.ReadAllLines(sFile)(0)
+            Threading.Thread.Sleep(50)
+        Next
+        Return Nothing
+    End Function
+
     ''' <summary>Raises a protected event method of a control, e.g. OnMouseUp, as a click does.</summary>
     Protected Shared Sub Raise(ByVal c As Control, ByVal sMethod As String, ByVal e As EventArgs)
         c.GetType.GetMethod(sMethod, BindingFlags.NonPublic Or BindingFlags.Instance, Nothing, {e.GetType}, Nothing).Invoke(c, {e})
