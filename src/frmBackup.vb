@@ -209,8 +209,9 @@ EntryNotFound:
             FolderBrowserDialog1.SelectedPath = sDummy
             FolderBrowserDialog1.Description = "Ziellaufwerk und Startordner ändern"
             If FolderBrowserDialog1.ShowDialog = DialogResult.OK Then
-                ' Mono puts its working directory before the drive ("/home/x/e:\/Sich"); Windows gives "E:\Sich".
-                dfZielLaufwerk.Text = FolderBrowserDialog1.SelectedPath.Substring(Math.Max(0, FolderBrowserDialog1.SelectedPath.IndexOf(":\") - 1))
+                ' Mono puts its working directory before the drive and "/" after it ("/home/x/e:\/Sich");
+                ' Windows gives "E:\Sich".
+                dfZielLaufwerk.Text = FolderBrowserDialog1.SelectedPath.Substring(Math.Max(0, FolderBrowserDialog1.SelectedPath.IndexOf(":\") - 1)).Replace("\/", "\")
             End If
         End If
     End Sub
@@ -607,6 +608,9 @@ Ende:
 
         If bLoadForm Then Exit Sub
         If Not nColIndex = 1 Then Exit Sub
+        ' Mono raises this while a typed row is still the new row, whose cells it reads as empty, and
+        ' adds the row right after; the check then runs once the row is there.
+        If dgvDir.Rows(nRowIndex).IsNewRow AndAlso dgvDir(1, nRowIndex).Value Is Nothing Then BeginInvoke(New MethodInvoker(Sub() If nRowIndex < dgvDir.NewRowIndex Then dgvDir_CellValueChanged(sender, e)))
         If dgvDir(1, nRowIndex).Value Is Nothing Then Exit Sub
         If Not bDatenFeldZielLaufUndQuellOrdnerOk(nRowIndex) Then Exit Sub
         nModWert = nRowIndex Mod 2
@@ -712,9 +716,9 @@ Ende:
         FolderBrowserDialog1.Description = "Quellordner neu / ändern"
         FolderBrowserDialog1.RootFolder = Environment.SpecialFolder.MyComputer
         If FolderBrowserDialog1.ShowDialog() = DialogResult.OK Then
-            ' The source always ends in "\". Mono puts its working directory before the drive
-            ' ("/home/x/d:\/Daten"); Windows gives "D:\Daten".
-            Dim sQuelle As String = FolderBrowserDialog1.SelectedPath.Substring(Math.Max(0, FolderBrowserDialog1.SelectedPath.IndexOf(":\") - 1)) & "\"
+            ' The source always ends in "\". Mono puts its working directory before the drive and "/"
+            ' after it ("/home/x/d:\/Daten"); Windows gives "D:\Daten".
+            Dim sQuelle As String = FolderBrowserDialog1.SelectedPath.Substring(Math.Max(0, FolderBrowserDialog1.SelectedPath.IndexOf(":\") - 1)).Replace("\/", "\") & "\"
             dgvDir(1, nRowIndex).Value = sQuelle
             dgvDir(0, nRowIndex).Value = True
             sSelectedPathQuelle = FolderBrowserDialog1.SelectedPath

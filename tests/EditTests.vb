@@ -22,7 +22,7 @@ Public Class EditTests
 
         RightClick(f.dfZielLaufwerk)
 
-        Assert.Matches("^e:\\/?Neu$", f.dfZielLaufwerk.Text)
+        Assert.Equal("e:\Neu", f.dfZielLaufwerk.Text)
     End Sub
 
     <Fact>
@@ -33,7 +33,7 @@ Public Class EditTests
 
         RightClickCell(f, 1, 0)
 
-        Assert.Matches("^d:\\/?Daten\\$", CStr(f.dgvDir(1, 0).Value))
+        Assert.Equal("d:\Daten\", f.dgvDir(1, 0).Value)
         Assert.Equal({True, "E:\Sich\"}, {f.dgvDir(0, 0).Value, f.dgvDir(2, 0).Value})
         Assert.Equal(2, f.dgvDir.RowCount)
         Assert.Null(f.dgvDir(1, 1).Value)
@@ -57,17 +57,28 @@ Public Class EditTests
         Assert.Null(f.dgvDir(1, 0).Value)
     End Sub
 
-    <Fact>
-    Public Sub TypedSourceGetsTargetAndNoLastCopy()
+    Private Shared Sub TypeSource(ByVal f As frmBackup, ByVal nRow As Integer, ByVal sText As String)
+        f.dgvDir.CurrentCell = f.dgvDir(1, nRow)
+        f.dgvDir.BeginEdit(True)
+        f.dgvDir.EditingControl.Text = sText
+        f.dgvDir.EndEdit()
+        Application.DoEvents()
+    End Sub
+
+    <Theory>
+    <InlineData(0)>
+    <InlineData(1)>
+    Public Sub TypedSourceGetsTargetAndNoLastCopy(ByVal nRow As Integer)
         Directory.CreateDirectory(Drive("D:\Daten"))
         Dim f = StartWithRows("D:\Alt\")
         f.dgvDir(3, 0).Value = "01.02.2023 10:00:00"
         f.dfZielLaufwerk.Text = "E:\Neu\"
 
-        f.dgvDir(1, 0).Value = "D:\Daten\"
+        TypeSource(f, nRow, "D:\Daten\")
 
         Assert.Empty(Messages)
-        Assert.Equal({"E:\Neu\", ""}, {f.dgvDir(2, 0).Value, f.dgvDir(3, 0).Value})
+        Assert.Equal({"D:\Daten\", "E:\Neu\", ""}, {f.dgvDir(1, nRow).Value, f.dgvDir(2, nRow).Value, f.dgvDir(3, nRow).Value})
+        Assert.Equal(nRow + 2, f.dgvDir.RowCount)
     End Sub
 
     <Theory>
@@ -77,7 +88,7 @@ Public Class EditTests
     Public Sub BadTypedSourceIsMarked(ByVal sQuelle As String, ByVal sMeldung As String)
         Dim f = StartWithRows("D:\Alt\")
 
-        f.dgvDir(1, 0).Value = sQuelle
+        TypeSource(f, 0, sQuelle)
 
         Assert.Equal(sMeldung, Assert.Single(Messages))
         Assert.Equal(Color.Red, f.dgvDir(1, 0).Style.BackColor)
