@@ -239,6 +239,11 @@ EntryNotFound:
         Application.DoEvents()
     End Sub
 
+    Private Sub pbCancel_KeyDown(sender As Object, e As KeyEventArgs) Handles pbCancel.KeyDown
+        ' Mono's DoEvents hands Esc to the focused pbCancel, not to the form's CancelButton.
+        If e.KeyCode = Keys.Escape Then pbCancel.PerformClick()
+    End Sub
+
     Private Sub pbExit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles pbExit.Click
         Me.Close()
     End Sub
@@ -316,6 +321,8 @@ EntryNotFound:
 
         ' pbCancel is also the form's CancelButton, so Esc triggers it too.
         pbCancel.Enabled = True
+        ' Mono leaves the focus on the disabled pbOk, where Esc is lost; Windows moves it on.
+        pbCancel.Focus()
 
         BevorBackup_Check()
         If bError Then

@@ -64,12 +64,17 @@ Public Class BackupTests
         Assert.All({0, 1, 2}, Sub(i) Assert.NotNull(f.dgvDir(4, i).Value))
     End Sub
 
-    <Fact>
-    Public Sub CancelStopsTheRunAndKeepsTheLastCopy()
+    <Theory>
+    <InlineData(False)>
+    <InlineData(True)>
+    Public Sub CancelStopsTheRunAndKeepsTheLastCopy(ByVal bEsc As Boolean)
         MakeFile("D:\Daten\a.txt", Alt)
         MakeFile("D:\Daten\sub\b.txt", Alt)
         Dim f = StartWithRows(True, {"D:\Daten\", "E:\Sich\", LetzteKopie.ToString})
-        AddHandler f.dfProtokoll.TextChanged, Sub() f.pbCancel.PerformClick()
+        f.pbOk.Focus()
+        AddHandler f.dfProtokoll.TextChanged, Sub()
+                                                  If bEsc Then Raise(f.ActiveControl, "OnKeyDown", New KeyEventArgs(Keys.Escape)) Else f.pbCancel.PerformClick()
+                                              End Sub
 
         f.pbOk.PerformClick()
 
