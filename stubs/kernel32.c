@@ -4,7 +4,8 @@
  * - WritePrivateProfileStringA as Windows writes an ini file.
  * - When preloaded (LD_PRELOAD), Windows paths for the whole process: "\" is a separator and a
  *   path component "X:" is the drive X, the folder X in the folder that WINDRIVES names; the
- *   mount tables list "x:\" for each such folder; mkdir makes missing parents.
+ *   mount tables list "x:\" for each such folder; mkdir makes missing parents; a program that
+ *   is started gets the Linux path for an argument that is a Windows path.
  */
 #define _GNU_SOURCE
 #include <ctype.h>
@@ -272,9 +273,29 @@ PATHCALL(int, statfs, (const char *path, struct statfs *st), (path, st))
 PATHCALL(int, statvfs, (const char *path, struct statvfs *st), (path, st))
 PATHCALL(int, utime, (const char *path, const struct utimbuf *t), (path, t))
 PATHCALL(int, utimes, (const char *path, const struct timeval t[2]), (path, t))
-PATHCALL(int, execve, (const char *path, char *const argv[], char *const envp[]), (path, argv, envp))
-PATHCALL(int, execv, (const char *path, char *const argv[]), (path, argv))
-PATHCALL(int, execvp, (const char *path, char *const argv[]), (path, argv))
+
+/* A program started with a Windows path ("D:\\Daten\\a.txt") as an argument gets its Linux path. */
+static char *const *winargs(char *const argv[])
+{
+    size_t n = 0, i;
+    char **out;
+    while (argv[n])
+        n++;
+    out = calloc(n + 1, sizeof *out);
+    for (i = 0; i < n; i++) {
+        const char *a = argv[i];
+        out[i] = argv[i];
+        if (i > 0 && isalpha((unsigned char)a[0]) && a[1] == ':' && (a[2] == '\\' || a[2] == '/')) {
+            char buf[PATH_MAX];
+            out[i] = strdup(winpath(a, buf));
+        }
+    }
+    return out;
+}
+
+PATHCALL(int, execve, (const char *path, char *const argv[], char *const envp[]), (path, winargs(argv), envp))
+PATHCALL(int, execv, (const char *path, char *const argv[]), (path, winargs(argv)))
+PATHCALL(int, execvp, (const char *path, char *const argv[]), (path, winargs(argv)))
 
 int rename(const char *from, const char *to)
 {
