@@ -904,13 +904,13 @@ Ende:
     End Sub
 
     Private Sub pbHelp_Click(sender As Object, e As EventArgs) Handles pbHelp.Click
-        ' Mono here does not hand a document to the desktop's program for it; xdg-open does.
+        ' Mono here fails on a document ("Access denied") instead of handing it to xdg-open.
         If Environment.OSVersion.Platform = PlatformID.Unix Then System.Diagnostics.Process.Start("xdg-open", "Help.pdf") : Exit Sub
         System.Diagnostics.Process.Start("Help.pdf")
     End Sub
 
     Private Sub pbProt_Click(sender As Object, e As EventArgs) Handles pbProt.Click
-        ' Mono here does not hand a document to the desktop's program for it; xdg-open does.
+        ' Mono here fails on a document ("Access denied") instead of handing it to xdg-open.
         If Environment.OSVersion.Platform = PlatformID.Unix Then System.Diagnostics.Process.Start("xdg-open", "BackupProt.txt") : Exit Sub
         System.Diagnostics.Process.Start("BackupProt.txt")
     End Sub

@@ -92,7 +92,7 @@ Public Class frmFileList
                     ' cutting them leaves the listed directory; "Dateiliste für C:\Daten" plus
                     ' "a.txt" opens "C:\Daten\a.txt". Changing that title breaks this path.
                     Dim sFile As String = Me.Text.Substring(15) & "\" & sFileListDir
-                    ' Mono here does not hand a document to the desktop's program for it; xdg-open does.
+                    ' Mono here fails on a document ("Access denied") instead of handing it to xdg-open.
                     If Environment.OSVersion.Platform = PlatformID.Unix Then Process.Start("xdg-open", """" & sFile & """") : Exit Sub
                     Process.Start(sFile)
                 End If

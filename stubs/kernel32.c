@@ -203,27 +203,20 @@ static int open_as(const char *name, const char *path, int flags, mode_t mode)
     return fd >= 0 ? fd : real(winpath(path, buf), flags, mode);
 }
 
-int open(const char *path, int flags, ...)
-{
-    mode_t mode = 0;
-    va_list ap;
-    va_start(ap, flags);
-    if (flags & (O_CREAT | O_TMPFILE))
-        mode = va_arg(ap, mode_t);
-    va_end(ap);
-    return open_as("open", path, flags, mode);
-}
+#define OPENCALL(name) \
+    int name(const char *path, int flags, ...) \
+    { \
+        mode_t mode = 0; \
+        va_list ap; \
+        va_start(ap, flags); \
+        if (flags & (O_CREAT | O_TMPFILE)) \
+            mode = va_arg(ap, mode_t); \
+        va_end(ap); \
+        return open_as(#name, path, flags, mode); \
+    }
 
-int open64(const char *path, int flags, ...)
-{
-    mode_t mode = 0;
-    va_list ap;
-    va_start(ap, flags);
-    if (flags & (O_CREAT | O_TMPFILE))
-        mode = va_arg(ap, mode_t);
-    va_end(ap);
-    return open_as("open64", path, flags, mode);
-}
+OPENCALL(open)
+OPENCALL(open64)
 
 FILE *fopen(const char *path, const char *how)
 {
@@ -231,11 +224,6 @@ FILE *fopen(const char *path, const char *how)
     int fd = mount_table(path);
     REAL(fopen);
     return fd >= 0 ? fdopen(fd, how) : real(winpath(path, buf), how);
-}
-
-FILE *fopen64(const char *path, const char *how)
-{
-    return fopen(path, how);
 }
 
 int mkdir(const char *path, mode_t mode)
@@ -260,8 +248,6 @@ int mkdir(const char *path, mode_t mode)
 
 PATHCALL(int, stat, (const char *path, struct stat *st), (path, st))
 PATHCALL(int, lstat, (const char *path, struct stat *st), (path, st))
-PATHCALL(int, stat64, (const char *path, struct stat64 *st), (path, st))
-PATHCALL(int, lstat64, (const char *path, struct stat64 *st), (path, st))
 PATHCALL(int, access, (const char *path, int how), (path, how))
 PATHCALL(DIR *, opendir, (const char *path), (path))
 PATHCALL(int, rmdir, (const char *path), (path))
