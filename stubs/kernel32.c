@@ -164,7 +164,7 @@ static int mount_table(const char *path)
     DIR *dir;
     struct dirent *d;
 
-    if (!info && strcmp(path, "/proc/mounts") != 0 && strcmp(path, "/proc/self/mounts") != 0)
+    if (!info && strcmp(path, "/proc/mounts") != 0)
         return -1;
     if (!drives || !*drives || !(dir = opendir(drives)))
         return -1;

@@ -35,13 +35,12 @@ Public MustInherit Class FormTest
     End Function
 
     ''' <summary>A file below the drive folders, e.g. "D:\Daten\a.txt", written with a time.</summary>
-    Protected Function MakeFile(ByVal sName As String, ByVal dtZeit As Date) As String
+    Protected Sub MakeFile(ByVal sName As String, ByVal dtZeit As Date)
         Dim sFile = Drive(sName)
         Directory.CreateDirectory(Path.GetDirectoryName(sFile))
         File.WriteAllText(sFile, sName)
         File.SetLastWriteTime(sFile, dtZeit)
-        Return sFile
-    End Function
+    End Sub
 
     Protected Function Drive(ByVal sName As String) As String
         Return Path.Combine(Dir, "drives", sName.Substring(0, 1), sName.Substring(3).Replace("\", "/"))
