@@ -597,6 +597,8 @@ Ende:
         ToolStripStatusLabel1.Text = "Quellordner neu eintragen oder ändern mit rechtem Mausklick; Doppelklick zeigt seinen Inhalt"
 
         If e.Button = MouseButtons.Right Then
+            ' Mono begins an edit of the current cell on a right mouse-down too; Windows begins none.
+            If dgvDir.IsCurrentCellInEditMode And dgvDir.CurrentCellAddress = New Point(nColIndex, nRowIndex) Then dgvDir.CancelEdit()
             If nColIndex = 1 Then
                 ' The target field is validated first, so the folder dialog opens only with a
                 ' usable target.

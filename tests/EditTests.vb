@@ -26,19 +26,28 @@ Public Class EditTests
     End Sub
 
     <Fact>
-    Public Sub SourceFolderFromTheDialogFillsTheRow()
+    Public Sub SourcesFromTheDialogFillRowsAndLeaveNoEditOpen()
         Directory.CreateDirectory(Drive("D:\Daten"))
+        Directory.CreateDirectory(Drive("D:\Bilder"))
         Dim f = StartWithRows()
-        Folder = "D:\Daten"
 
-        RightClickCell(f, 1, 0)
+        For Each sOrdner In {"D:\Daten", "D:\Bilder", ""}
+            Folder = sOrdner
+            f.dgvDir.CurrentCell = f.dgvDir(1, f.dgvDir.NewRowIndex)
+            ClickCell(f, MouseButtons.Right, 1, f.dgvDir.NewRowIndex)
+            Assert.False(f.dgvDir.IsCurrentCellInEditMode)
+        Next
+        ClickCell(f, MouseButtons.Left, 2, 0)
+        Application.DoEvents()
 
-        Assert.Equal("d:\Daten\", f.dgvDir(1, 0).Value)
-        Assert.Equal({True, "E:\Sich\"}, {f.dgvDir(0, 0).Value, f.dgvDir(2, 0).Value})
-        Assert.Equal(2, f.dgvDir.RowCount)
-        Assert.Null(f.dgvDir(1, 1).Value)
+        Assert.Empty(Messages)
+        Assert.Equal({"d:\Daten\", "d:\Bilder\"}, Sources(f))
+        Assert.Equal({True, "E:\Sich\"}, {f.dgvDir(0, 1).Value, f.dgvDir(2, 1).Value})
+        Assert.Null(f.dgvDir(1, 2).Value)
         Assert.Contains("SelectedPathQuelle=", Ini)
-        Assert.Contains("Daten", Ini)
+        Assert.Contains("Bilder", Ini)
+        f.pbExit.PerformClick()
+        Assert.Contains("AnzDirs=2", Ini)
     End Sub
 
     <Theory>
@@ -50,7 +59,7 @@ Public Class EditTests
         f.dfZielLaufwerk.Text = sZiel
         Folder = "D:\"
 
-        RightClickCell(f, 1, 0)
+        ClickCell(f, MouseButtons.Right, 1, 0)
 
         Assert.Equal(sMeldung, Assert.Single(Messages))
         Assert.Equal(Color.Red, f.dfZielLaufwerk.BackColor)

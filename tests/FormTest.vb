@@ -73,13 +73,19 @@ Public MustInherit Class FormTest
         Raise(c, "OnMouseUp", New MouseEventArgs(MouseButtons.Right, 1, 5, 5, 0))
     End Sub
 
-    Protected Shared Sub RightClickCell(ByVal f As frmBackup, ByVal nCol As Integer, ByVal nRow As Integer)
-        Raise(f.dgvDir, "OnCellMouseUp", New DataGridViewCellMouseEventArgs(nCol, nRow, 5, 5, New MouseEventArgs(MouseButtons.Right, 1, 5, 5, 0)))
+    ''' <summary>A mouse-down and mouse-up on a cell of the list, through the grid's own mouse handling.</summary>
+    Protected Shared Sub ClickCell(ByVal f As frmBackup, ByVal button As MouseButtons, ByVal nCol As Integer, ByVal nRow As Integer)
+        Dim r = f.dgvDir.GetCellDisplayRectangle(nCol, nRow, False)
+        Dim e As New MouseEventArgs(button, 1, r.X + 5, r.Y + 5, 0)
+        Raise(f.dgvDir, "OnMouseDown", e)
+        Raise(f.dgvDir, "OnMouseUp", e)
     End Sub
 
     Private Sub Watch_Tick(sender As Object, e As EventArgs) Handles Watch.Tick
         For Each f As Form In New ArrayList(Application.OpenForms)
             If Seen.Contains(f) Then Continue For
+            ' Mono shows a dialog's same form again at its next ShowDialog.
+            AddHandler f.VisibleChanged, Sub() Seen.Remove(f)
             Select Case f.GetType.Name
                 Case "MessageBoxForm"
                     Seen.Add(f)
