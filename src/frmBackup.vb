@@ -379,6 +379,12 @@ EntryNotFound:
                             Backup_Execute(subdir, Target, lastCopy, Writer)
                         End If
                     Next
+                    ' A cancel in the row's own files or its last subfolder ends the run the same way.
+                    If bCancel Then
+                        Writer.Close()
+                        Writer = Nothing
+                        GoTo Ende
+                    End If
 
                     If Not bError Then
                         ' The next changed-only run compares file times against this time. It is

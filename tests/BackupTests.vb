@@ -84,6 +84,22 @@ Public Class BackupTests
         Assert.False(f.pbCancel.Enabled)
     End Sub
 
+    <Fact>
+    Public Sub CancelInAFolderWithoutSubfoldersEndsTheRun()
+        MakeFile("D:\Daten\a.txt", Alt)
+        MakeFile("D:\Daten\b.txt", Alt)
+        MakeFile("D:\Bilder\c.txt", Alt)
+        Dim f = StartWithRows(True, {"D:\Daten\", "E:\Sich\", LetzteKopie.ToString}, {"D:\Bilder\", "E:\Sich\", ""})
+        AddHandler f.dfProtokoll.TextChanged, Sub() f.pbCancel.PerformClick()
+
+        f.pbOk.PerformClick()
+
+        Assert.Single(Directory.GetFiles(Drive("E:\Sich\Daten")))
+        Assert.Equal(LetzteKopie.ToString, f.dgvDir(3, 0).Value)
+        Assert.Equal("", f.dgvDir(3, 1).Value)
+        Assert.False(Directory.Exists(Drive("E:\Sich\Bilder")))
+    End Sub
+
     <Theory>
     <InlineData("D:\Fehlt\", "E:\Sich\", 1, "Der Quellorder D:\Fehlt\ ist nicht vorhanden!")>
     <InlineData("D:\Daten\", "X:\Sich\", 2, "Das Ziellaufwerk X:\ ist nicht vorhanden!")>
