@@ -84,8 +84,6 @@ Public MustInherit Class FormTest
     Private Sub Watch_Tick(sender As Object, e As EventArgs) Handles Watch.Tick
         For Each f As Form In New ArrayList(Application.OpenForms)
             If Seen.Contains(f) Then Continue For
-            ' Mono shows a dialog's same form again at its next ShowDialog.
-            AddHandler f.VisibleChanged, Sub() Seen.Remove(f)
             Select Case f.GetType.Name
                 Case "MessageBoxForm"
                     Seen.Add(f)
@@ -93,6 +91,8 @@ Public MustInherit Class FormTest
                     Press(f, Answer)
                 Case "DialogForm"
                     Seen.Add(f)
+                    ' Mono shows the same dialog form again at its next ShowDialog.
+                    AddHandler f.VisibleChanged, Sub() Seen.Remove(f)
                     PickFolder(f)
                 Case "frmFileList"
                     Seen.Add(f)
