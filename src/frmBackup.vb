@@ -57,22 +57,23 @@ Public Class frmBackup
         WritePrivateProfileString("Shutdown", "frmLocationY", Me.Location.Y.ToString, sCurrentDirectory & "Backup.ini")
         WritePrivateProfileString("Shutdown", "SplitterDistance", CStr(Me.SplitContainer1.SplitterDistance), sCurrentDirectory & "Backup.ini")
 
-        ' Only rows with both a source and a target are written; AnzDirs gets their count.
+        ' Only rows with both a source and a target are written, numbered from 0 without gaps;
+        ' AnzDirs gets their count.
         nAnzDirs = 0
         For i As Integer = 0 To dgvDir.RowCount - 1
             If Not (dgvDir(1, i).Value Is Nothing) And Not (dgvDir(2, i).Value Is Nothing) Then
 
-                WritePrivateProfileString("Shutdown", "DirSelected" & i, CBool(dgvDir(0, i).Value).ToString, sCurrentDirectory & "Backup.ini")
+                WritePrivateProfileString("Shutdown", "DirSelected" & nAnzDirs, CBool(dgvDir(0, i).Value).ToString, sCurrentDirectory & "Backup.ini")
 
                 sSource = Trim(dgvDir(1, i).Value.ToString)
-                WritePrivateProfileString("Shutdown", "SourceDir" & i, sSource, sCurrentDirectory & "Backup.ini")
+                WritePrivateProfileString("Shutdown", "SourceDir" & nAnzDirs, sSource, sCurrentDirectory & "Backup.ini")
 
                 sTarget = Trim(dgvDir(2, i).Value.ToString)
-                WritePrivateProfileString("Shutdown", "TargetDir" & i, sTarget, sCurrentDirectory & "Backup.ini")
+                WritePrivateProfileString("Shutdown", "TargetDir" & nAnzDirs, sTarget, sCurrentDirectory & "Backup.ini")
 
                 ' Nothing is stored as empty text, which reads back as "never copied".
                 If dgvDir(3, i).Value Is Nothing Then dgvDir(3, i).Value = ""
-                WritePrivateProfileString("Shutdown", "LastCopy" & i, dgvDir(3, i).Value.ToString, sCurrentDirectory & "Backup.ini")
+                WritePrivateProfileString("Shutdown", "LastCopy" & nAnzDirs, dgvDir(3, i).Value.ToString, sCurrentDirectory & "Backup.ini")
 
                 nAnzDirs += 1
             End If
@@ -330,6 +331,7 @@ EntryNotFound:
             GoTo Ende
         End If
 
+        Dim Writer As StreamWriter = Nothing
         Try
 
             Dim lastCopy As New Date
@@ -339,7 +341,7 @@ EntryNotFound:
             ' The relative name resolves against the working directory, not sCurrentDirectory, and
             ' pbProt opens the same name. The StreamWriter replaces the file, so it holds only the
             ' latest run.
-            Dim Writer As StreamWriter = New StreamWriter("BackupProt.txt")
+            Writer = New StreamWriter("BackupProt.txt")
             ToolStripStatusLabel1.BackColor = Color.LightGreen
             For x As Integer = 0 To dgvDir.RowCount - 1
                 ' CBool of an empty check cell is False, so unticked and new rows are skipped.
@@ -355,8 +357,9 @@ EntryNotFound:
                     Target = dgvDir(2, x).Value.ToString
 
                     ' Cleared for each row, so a cancel takes effect only while this row is being
-                    ' copied.
+                    ' copied, and a copy error in any of its folders keeps its last-copy date.
                     bCancel = False
+                    bError = False
                     If x > 0 Then
                         dgvDir.Rows(x - 1).Selected = False
                     End If
@@ -401,6 +404,8 @@ EntryNotFound:
             If cbShutDown.Checked Then ShutDown()
 
         Catch ex As Exception
+            ' The protocol is closed here too, so its lines so far are written and the file is free.
+            If Writer IsNot Nothing Then Writer.Close()
             MsgBox(ex.Message, MsgBoxStyle.Question, "Backup - Fehler")
         End Try
 Ende:
@@ -640,6 +645,8 @@ Ende:
                 dgvDir(1, nRowIndex).Style.BackColor = Color.WhiteSmoke
             End If
 
+            ' The target must end in "\" because file paths are appended to it in Backup_Execute.
+            If Not dfZielLaufwerk.Text.EndsWith("\") Then dfZielLaufwerk.Text = dfZielLaufwerk.Text & "\"
             dgvDir(2, nRowIndex).Value = dfZielLaufwerk.Text
             ' A new source folder clears the last-copy date, so the next changed-only run copies
             ' every file of it.
@@ -845,7 +852,6 @@ Ende:
 
 
     Private Sub Backup_Execute(ByVal sQuellOrdner As String, ByVal sZielOrdner As String, ByVal dtLastCopy As Date, ByVal writer As StreamWriter)
-        bError = False
         Try
             Me.Cursor = Cursors.WaitCursor
 

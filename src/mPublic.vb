@@ -33,6 +33,8 @@ Module mPublic
         ' sFileName is ByRef, so the joined path is written back to the caller; the constant
         ' sIniDatei is passed as a temporary copy and stays unchanged.
         sFileName = sCurrentDirectory & sFileName
+        ' A file that is not there yet is read as an empty one: the default comes back, no error.
+        If Not File.Exists(sFileName) Then Return sWert
 
         ' Encoding.Default reads the ANSI code page that WritePrivateProfileStringA writes.
         Dim objInput As New StreamReader(sFileName, System.Text.Encoding.Default)

@@ -85,6 +85,20 @@ Public Class BackupTests
     End Sub
 
     <Fact>
+    Public Sub CopyErrorKeepsTheLastCopyOfTheRow()
+        MakeFile("D:\Daten\a.txt", Alt)
+        MakeFile("D:\Daten\sub\b.txt", Alt)
+        Directory.CreateDirectory(Drive("E:\Sich\Daten\a.txt"))
+        Dim f = StartWithRows(True, {"D:\Daten\", "E:\Sich\", LetzteKopie.ToString})
+
+        f.pbOk.PerformClick()
+
+        Assert.Contains("a.txt", Assert.Single(Messages))
+        Assert.True(File.Exists(Drive("E:\Sich\Daten\sub\b.txt")))
+        Assert.Equal(LetzteKopie.ToString, f.dgvDir(3, 0).Value)
+    End Sub
+
+    <Fact>
     Public Sub CancelInAFolderWithoutSubfoldersEndsTheRun()
         MakeFile("D:\Daten\a.txt", Alt)
         MakeFile("D:\Daten\b.txt", Alt)

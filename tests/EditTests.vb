@@ -66,22 +66,14 @@ Public Class EditTests
         Assert.Null(f.dgvDir(1, 0).Value)
     End Sub
 
-    Private Shared Sub TypeSource(ByVal f As frmBackup, ByVal nRow As Integer, ByVal sText As String)
-        f.dgvDir.CurrentCell = f.dgvDir(1, nRow)
-        f.dgvDir.BeginEdit(True)
-        f.dgvDir.EditingControl.Text = sText
-        f.dgvDir.EndEdit()
-        Application.DoEvents()
-    End Sub
-
     <Theory>
-    <InlineData(0)>
-    <InlineData(1)>
-    Public Sub TypedSourceGetsTargetAndNoLastCopy(ByVal nRow As Integer)
+    <InlineData(0, "E:\Neu\")>
+    <InlineData(1, "E:\Neu")>
+    Public Sub TypedSourceGetsTargetAndNoLastCopy(ByVal nRow As Integer, ByVal sZiel As String)
         Directory.CreateDirectory(Drive("D:\Daten"))
         Dim f = StartWithRows("D:\Alt\")
         f.dgvDir(3, 0).Value = "01.02.2023 10:00:00"
-        f.dfZielLaufwerk.Text = "E:\Neu\"
+        f.dfZielLaufwerk.Text = sZiel
 
         TypeSource(f, nRow, "D:\Daten\")
 

@@ -51,6 +51,24 @@ Public Class FileListTests
     End Sub
 
     <Fact>
+    Public Sub ListWithoutIniOpensAtItsDefaults()
+        Directory.CreateDirectory(Drive("D:\Daten"))
+        WriteIni("AnzDirs=1", "DirSelected0=True", "SourceDir0=D:\Daten\", "TargetDir0=E:\Sich\", "LastCopy0=")
+        Dim f = Start()
+        File.Delete(Path.Combine(Dir, "Backup.ini"))
+        Dim groesse As Size
+        OnList = Sub(list)
+                     groesse = list.Size
+                     list.pbExit.PerformClick()
+                 End Sub
+
+        Raise(f.dgvDir, "OnCellDoubleClick", New DataGridViewCellEventArgs(1, 0))
+
+        Assert.Empty(Messages)
+        Assert.Equal(New Size(500, 600), groesse)
+    End Sub
+
+    <Fact>
     Public Sub MissingFolderShowsItsMessage()
         WriteIni("AnzDirs=1", "DirSelected0=True", "SourceDir0=D:\Fehlt\", "TargetDir0=E:\Sich\", "LastCopy0=")
         Dim f = Start()

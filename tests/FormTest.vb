@@ -81,6 +81,15 @@ Public MustInherit Class FormTest
         Raise(f.dgvDir, "OnMouseUp", e)
     End Sub
 
+    ''' <summary>Types a source folder into a cell of the list and ends the edit, as Enter does.</summary>
+    Protected Shared Sub TypeSource(ByVal f As frmBackup, ByVal nRow As Integer, ByVal sText As String)
+        f.dgvDir.CurrentCell = f.dgvDir(1, nRow)
+        f.dgvDir.BeginEdit(True)
+        f.dgvDir.EditingControl.Text = sText
+        f.dgvDir.EndEdit()
+        Application.DoEvents()
+    End Sub
+
     Private Sub Watch_Tick(sender As Object, e As EventArgs) Handles Watch.Tick
         For Each f As Form In New ArrayList(Application.OpenForms)
             If Seen.Contains(f) Then Continue For

@@ -34,23 +34,29 @@ Public Class StartTests
     Public Sub CloseSavesAllAndSecondStartShowsIt()
         WriteIni("AnzDirs=2", "DirSelected0=True", "SourceDir0=D:\Daten\", "TargetDir0=E:\Sich\", "LastCopy0=",
                  "DirSelected1=True", "SourceDir1=D:\Bilder\", "TargetDir1=E:\Sich\", "LastCopy1=")
+        Directory.CreateDirectory(Drive("D:\Daten"))
         Dim f = Start()
         f.obSaveOnlyChanged.Checked = True
-        f.dfZielLaufwerk.Text = "E:\Neu\"
         f.dgvDir.CurrentCell = f.dgvDir(1, 0)
         f.pbDelete.PerformClick()
+        ' A row left without a target, with a complete row after it.
+        f.dfZielLaufwerk.Text = ""
+        TypeSource(f, 1, "D:\Neu\")
+        f.dfZielLaufwerk.Text = "E:\Neu\"
+        TypeSource(f, 2, "D:\Daten\")
         f.Size = New Size(800, 500)
         f.pbExit.PerformClick()
 
         Assert.Contains("SaveAlle=False", Ini)
         Assert.Contains("frmBreite=800", Ini)
         Assert.Contains("SplitterDistance=", Ini)
-        Assert.Contains("AnzDirs=1", Ini)
+        Assert.Contains("AnzDirs=2", Ini)
+        Assert.Contains("SourceDir1=D:\Daten\", Ini)
         f = Start()
         Assert.True(f.obSaveOnlyChanged.Checked)
         Assert.Equal("E:\Neu\", f.dfZielLaufwerk.Text)
-        Assert.Equal(2, f.dgvDir.RowCount)
-        Assert.Equal("D:\Bilder\", f.dgvDir(1, 0).Value)
+        Assert.Equal(3, f.dgvDir.RowCount)
+        Assert.Equal({"D:\Bilder\", "D:\Daten\"}, {f.dgvDir(1, 0).Value, f.dgvDir(1, 1).Value})
         Assert.Equal(New Size(800, 500), f.Size)
     End Sub
 
