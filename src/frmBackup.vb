@@ -877,18 +877,18 @@ Ende:
                         ' source starting with a drive letter and ":\".
                         sZielOrdnerSaved = sZielOrdner & Datei.Substring(3)
                         ToolStripStatusLabel1.Text = "Kopieren: " & Datei & " -> " & sZielOrdnerSaved
-                        writer.WriteLine("Kopieren: " & Datei & " -> " & sZielOrdnerSaved & " erfolgreich")
                         dfProtokoll.Text = dfProtokoll.Text & "Kopieren: " & Datei & " -> " & sZielOrdnerSaved & vbNewLine
                         Application.DoEvents()
                         My.Computer.FileSystem.CopyFile(Datei, sZielOrdnerSaved, Microsoft.VisualBasic.FileIO.UIOption.OnlyErrorDialogs, Microsoft.VisualBasic.FileIO.UICancelOption.DoNothing)
+                        writer.WriteLine("Kopieren: " & Datei & " -> " & sZielOrdnerSaved & " erfolgreich")
                     End If
                 Else
                     sZielOrdnerSaved = sZielOrdner & Datei.Substring(3)
                     ToolStripStatusLabel1.Text = "Kopieren: " & Datei & " -> " & sZielOrdnerSaved
-                    writer.WriteLine("Kopieren: " & Datei & " -> " & sZielOrdnerSaved & " erfolgreich")
                     dfProtokoll.Text = dfProtokoll.Text & "Kopieren: " & Datei & " -> " & sZielOrdnerSaved & vbNewLine
                     Application.DoEvents()
                     My.Computer.FileSystem.CopyFile(Datei, sZielOrdnerSaved, Microsoft.VisualBasic.FileIO.UIOption.OnlyErrorDialogs, Microsoft.VisualBasic.FileIO.UICancelOption.DoNothing)
+                    writer.WriteLine("Kopieren: " & Datei & " -> " & sZielOrdnerSaved & " erfolgreich")
                 End If
             Next Datei
 

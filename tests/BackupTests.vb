@@ -96,6 +96,7 @@ Public Class BackupTests
         Assert.Contains("a.txt", Assert.Single(Messages))
         Assert.True(File.Exists(Drive("E:\Sich\Daten\sub\b.txt")))
         Assert.Equal(LetzteKopie.ToString, f.dgvDir(3, 0).Value)
+        Assert.DoesNotContain("a.txt erfolgreich", File.ReadAllText(Path.Combine(Dir, "BackupProt.txt")))
     End Sub
 
     <Fact>
