@@ -44,18 +44,18 @@ Public Class frmBackup
         Dim sSource As String = ""
         Dim sTarget As String = ""
         If obSaveAlle.Checked = True Then
-            WritePrivateProfileString("Shutdown", "SaveAlle", "True", sCurrentDirectory & "Backup.ini")
+            WritePrivateProfileString("Shutdown", "SaveAlle", "True", sCurrentDirectory & sIniDatei)
         Else
-            WritePrivateProfileString("Shutdown", "SaveAlle", "False", sCurrentDirectory & "Backup.ini")
+            WritePrivateProfileString("Shutdown", "SaveAlle", "False", sCurrentDirectory & sIniDatei)
         End If
-        WritePrivateProfileString("Shutdown", "StandardLW", dfZielLaufwerk.Text, sCurrentDirectory & "Backup.ini")
+        WritePrivateProfileString("Shutdown", "StandardLW", dfZielLaufwerk.Text, sCurrentDirectory & sIniDatei)
 
 
-        WritePrivateProfileString("Shutdown", "frmBreite", Me.Width.ToString, sCurrentDirectory & "Backup.ini")
-        WritePrivateProfileString("Shutdown", "frmHoehe", Me.Height.ToString, sCurrentDirectory & "Backup.ini")
-        WritePrivateProfileString("Shutdown", "frmLocationX", Me.Location.X.ToString, sCurrentDirectory & "Backup.ini")
-        WritePrivateProfileString("Shutdown", "frmLocationY", Me.Location.Y.ToString, sCurrentDirectory & "Backup.ini")
-        WritePrivateProfileString("Shutdown", "SplitterDistance", CStr(Me.SplitContainer1.SplitterDistance), sCurrentDirectory & "Backup.ini")
+        WritePrivateProfileString("Shutdown", "frmBreite", Me.Width.ToString, sCurrentDirectory & sIniDatei)
+        WritePrivateProfileString("Shutdown", "frmHoehe", Me.Height.ToString, sCurrentDirectory & sIniDatei)
+        WritePrivateProfileString("Shutdown", "frmLocationX", Me.Location.X.ToString, sCurrentDirectory & sIniDatei)
+        WritePrivateProfileString("Shutdown", "frmLocationY", Me.Location.Y.ToString, sCurrentDirectory & sIniDatei)
+        WritePrivateProfileString("Shutdown", "SplitterDistance", CStr(Me.SplitContainer1.SplitterDistance), sCurrentDirectory & sIniDatei)
 
         ' Only rows with both a source and a target are written, numbered from 0 without gaps;
         ' AnzDirs gets their count.
@@ -63,24 +63,24 @@ Public Class frmBackup
         For i As Integer = 0 To dgvDir.RowCount - 1
             If Not (dgvDir(1, i).Value Is Nothing) And Not (dgvDir(2, i).Value Is Nothing) Then
 
-                WritePrivateProfileString("Shutdown", "DirSelected" & nAnzDirs, CBool(dgvDir(0, i).Value).ToString, sCurrentDirectory & "Backup.ini")
+                WritePrivateProfileString("Shutdown", "DirSelected" & nAnzDirs, CBool(dgvDir(0, i).Value).ToString, sCurrentDirectory & sIniDatei)
 
                 sSource = Trim(dgvDir(1, i).Value.ToString)
-                WritePrivateProfileString("Shutdown", "SourceDir" & nAnzDirs, sSource, sCurrentDirectory & "Backup.ini")
+                WritePrivateProfileString("Shutdown", "SourceDir" & nAnzDirs, sSource, sCurrentDirectory & sIniDatei)
 
                 sTarget = Trim(dgvDir(2, i).Value.ToString)
-                WritePrivateProfileString("Shutdown", "TargetDir" & nAnzDirs, sTarget, sCurrentDirectory & "Backup.ini")
+                WritePrivateProfileString("Shutdown", "TargetDir" & nAnzDirs, sTarget, sCurrentDirectory & sIniDatei)
 
                 ' Nothing is stored as empty text, which reads back as "never copied".
                 If dgvDir(3, i).Value Is Nothing Then dgvDir(3, i).Value = ""
-                WritePrivateProfileString("Shutdown", "LastCopy" & nAnzDirs, dgvDir(3, i).Value.ToString, sCurrentDirectory & "Backup.ini")
+                WritePrivateProfileString("Shutdown", "LastCopy" & nAnzDirs, dgvDir(3, i).Value.ToString, sCurrentDirectory & sIniDatei)
 
                 nAnzDirs += 1
             End If
 
         Next i
 
-        WritePrivateProfileString("Shutdown", "AnzDirs", nAnzDirs.ToString, sCurrentDirectory & "Backup.ini")
+        WritePrivateProfileString("Shutdown", "AnzDirs", nAnzDirs.ToString, sCurrentDirectory & sIniDatei)
 
     End Sub
 
@@ -102,14 +102,14 @@ Public Class frmBackup
 
         ' An empty ini makes every read return its default, so the first run starts with no rows
         ' and the default window size.
-        If My.Computer.FileSystem.FileExists(sCurrentDirectory & "Backup.ini") = False Then
+        If My.Computer.FileSystem.FileExists(sCurrentDirectory & sIniDatei) = False Then
             Dim fs As FileStream
-            fs = File.Create(sCurrentDirectory & "Backup.ini")
+            fs = File.Create(sCurrentDirectory & sIniDatei)
             fs.Close()
         End If
 
         ' The text saved at close is "True" or "False" and converts to Boolean here.
-        If oProfileString_Get("Shutdown", "SaveAlle", "True", sDummy, sCurrentDirectory, "Backup.ini") Then
+        If oProfileString_Get("Shutdown", "SaveAlle", "True", sDummy, sCurrentDirectory, sIniDatei) Then
             obSaveAlle.Checked = True
             obSaveOnlyChanged.Checked = False
         Else
@@ -117,13 +117,13 @@ Public Class frmBackup
             obSaveOnlyChanged.Checked = True
         End If
 
-        dfZielLaufwerk.Text = oProfileString_Get(cSection, "StandardLW", "", sDummy, sCurrentDirectory, "Backup.ini")
+        dfZielLaufwerk.Text = oProfileString_Get(cSection, "StandardLW", "", sDummy, sCurrentDirectory, sIniDatei)
 
         texte = "SelectedPathQuelle"
-        oProfileString_Get(cSection, texte, "", sSelectedPathQuelle, sCurrentDirectory, "Backup.ini")
+        oProfileString_Get(cSection, texte, "", sSelectedPathQuelle, sCurrentDirectory, sIniDatei)
         If bError Then Exit Sub
         texte = "AnzDirs"
-        oProfileString_Get(cSection, texte, "0", sDummy, sCurrentDirectory, "Backup.ini")
+        oProfileString_Get(cSection, texte, "0", sDummy, sCurrentDirectory, sIniDatei)
         If bError Then Exit Sub
         ' nAnzDirs holds the highest index, not the count. AnzDirs=3 gives arrays 0..2; AnzDirs=0
         ' gives -1, empty arrays and no grid rows.
@@ -134,7 +134,7 @@ Public Class frmBackup
         ReDim sLastCopy(nAnzDirs)
         For i As Integer = 0 To nAnzDirs
             texte = "DirSelected" & i
-            oProfileString_Get(cSection, texte, "UNBEKANNT", sDummy, sCurrentDirectory, "Backup.ini")
+            oProfileString_Get(cSection, texte, "UNBEKANNT", sDummy, sCurrentDirectory, sIniDatei)
             If bError Then Exit Sub
             ' Any missing entry of a listed row aborts the load and sets bError, which makes
             ' frmBackup_Load end the program.
@@ -142,19 +142,19 @@ Public Class frmBackup
             bDirSelected(i) = CBool(sDummy)
 
             texte = "SourceDir" & i
-            oProfileString_Get(cSection, texte, "UNBEKANNT", sDummy, sCurrentDirectory, "Backup.ini")
+            oProfileString_Get(cSection, texte, "UNBEKANNT", sDummy, sCurrentDirectory, sIniDatei)
             If bError Then Exit Sub
             If sDummy = "UNBEKANNT" Then GoTo EntryNotFound
             sSourceDir(i) = Trim(sDummy)
 
             texte = "TargetDir" & i
-            oProfileString_Get(cSection, texte, "UNBEKANNT", sDummy, sCurrentDirectory, "Backup.ini")
+            oProfileString_Get(cSection, texte, "UNBEKANNT", sDummy, sCurrentDirectory, sIniDatei)
             If bError Then Exit Sub
             If sDummy = "UNBEKANNT" Then GoTo EntryNotFound
             sTargetDir(i) = Trim(sDummy)
 
             texte = "LastCopy" & i
-            oProfileString_Get(cSection, texte, "UNBEKANNT", sLastCopy(i), sCurrentDirectory, "Backup.ini")
+            oProfileString_Get(cSection, texte, "UNBEKANNT", sLastCopy(i), sCurrentDirectory, sIniDatei)
             If bError Then Exit Sub
             ' A missing LastCopy is not an error; empty means the folder was never copied.
             If sLastCopy(i) = "UNBEKANNT" Then sLastCopy(i) = ""
@@ -166,27 +166,27 @@ Public Class frmBackup
 
 
         texte = "frmBreite"
-        nFrmBreite = CInt(oProfileString_Get(cSection, texte, "950", sDummy, sCurrentDirectory, "Backup.ini"))
+        nFrmBreite = CInt(oProfileString_Get(cSection, texte, "950", sDummy, sCurrentDirectory, sIniDatei))
         ' Sizes below the minimum fall back to the defaults so the form cannot open too small to
         ' use.
         If nFrmBreite < 200 Then nFrmBreite = 950
 
         texte = "frmHoehe"
-        nFrmHoehe = CInt(oProfileString_Get(cSection, texte, "600", sDummy, sCurrentDirectory, "Backup.ini"))
+        nFrmHoehe = CInt(oProfileString_Get(cSection, texte, "600", sDummy, sCurrentDirectory, sIniDatei))
         If nFrmHoehe < 50 Then nFrmHoehe = 600
 
         texte = "frmLocationX"
-        nFrmLocationX = CInt(oProfileString_Get(cSection, texte, "30", sDummy, sCurrentDirectory, "Backup.ini"))
+        nFrmLocationX = CInt(oProfileString_Get(cSection, texte, "30", sDummy, sCurrentDirectory, sIniDatei))
         ' Windows reports -32000 for a window closed while minimized; without this the form would
         ' reopen off-screen.
         If nFrmLocationX = -32000 Then nFrmLocationX = 30
 
         texte = "frmLocationY"
-        nFrmLocationY = CInt(oProfileString_Get(cSection, texte, "30", sDummy, sCurrentDirectory, "Backup.ini"))
+        nFrmLocationY = CInt(oProfileString_Get(cSection, texte, "30", sDummy, sCurrentDirectory, sIniDatei))
         If nFrmLocationY = -32000 Then nFrmLocationY = 30
 
         texte = "SplitterDistance"
-        nSplitterDistance = CInt(oProfileString_Get(cSection, texte, "333", sDummy, sCurrentDirectory, "Backup.ini"))
+        nSplitterDistance = CInt(oProfileString_Get(cSection, texte, "333", sDummy, sCurrentDirectory, sIniDatei))
 
         Me.Width = nFrmBreite
         Me.Height = nFrmHoehe
@@ -196,7 +196,7 @@ Public Class frmBackup
         Exit Sub
 EntryNotFound:
         MsgBox("The entry " & vbCrLf & vbCrLf & texte & vbCrLf & vbCrLf & _
-         " was Not Found in " & sCurrentDirectory & "Backup.ini", MsgBoxStyle.Critical, "Backup - Error reading Initializations File")
+         " was Not Found in " & sCurrentDirectory & sIniDatei, MsgBoxStyle.Critical, "Backup - Error reading Initializations File")
         bError = True
         Exit Sub
     End Sub
@@ -205,7 +205,7 @@ EntryNotFound:
         If e.Button = MouseButtons.Right Then
             Dim sDummy As String = ""
             ' The dialog starts at the saved StandardLW, not at the text currently in the field.
-            sDummy = oProfileString_Get("Shutdown", "StandardLW", "", sDummy, sCurrentDirectory, "Backup.ini")
+            sDummy = oProfileString_Get("Shutdown", "StandardLW", "", sDummy, sCurrentDirectory, sIniDatei)
 
             FolderBrowserDialog1.SelectedPath = sDummy
             FolderBrowserDialog1.Description = "Ziellaufwerk und Startordner ändern"
@@ -748,7 +748,7 @@ Ende:
             If Not dfZielLaufwerk.Text.EndsWith("\") Then dfZielLaufwerk.Text = dfZielLaufwerk.Text & "\"
             dgvDir(2, nRowIndex).Value = dfZielLaufwerk.Text
             ' Saved at once so the dialog starts in this folder next time.
-            WritePrivateProfileString("Shutdown", "SelectedPathQuelle", sSelectedPathQuelle, sCurrentDirectory & "Backup.ini")
+            WritePrivateProfileString("Shutdown", "SelectedPathQuelle", sSelectedPathQuelle, sCurrentDirectory & sIniDatei)
             ' The bottom row's values are copied into a row added just above it, and the bottom
             ' row is then blanked.
             If dgvDir.Rows(dgvDir.RowCount - 1).Cells(3).Value Is Nothing Then

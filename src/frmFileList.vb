@@ -64,10 +64,10 @@ Public Class frmFileList
     ''' </summary>
     Private Sub pbExit_Click(sender As Object, e As EventArgs) Handles pbExit.Click
         'Hier werden die Werte der Maske mit den Grössen und Positionen in die Ini-Datei geschrieben
-        WritePrivateProfileString("Filelist", "frmBreite", Me.Width.ToString(), sCurrentDirectory & "Backup.ini")
-        WritePrivateProfileString("Filelist", "frmHoehe", Me.Height.ToString(), sCurrentDirectory & "Backup.ini")
-        WritePrivateProfileString("Filelist", "frmLocationX", Me.Location.X.ToString, sCurrentDirectory & "Backup.ini")
-        WritePrivateProfileString("Filelist", "frmLocationY", Me.Location.Y.ToString, sCurrentDirectory & "Backup.ini")
+        WritePrivateProfileString("Filelist", "frmBreite", Me.Width.ToString(), sCurrentDirectory & sIniDatei)
+        WritePrivateProfileString("Filelist", "frmHoehe", Me.Height.ToString(), sCurrentDirectory & sIniDatei)
+        WritePrivateProfileString("Filelist", "frmLocationX", Me.Location.X.ToString, sCurrentDirectory & sIniDatei)
+        WritePrivateProfileString("Filelist", "frmLocationY", Me.Location.Y.ToString, sCurrentDirectory & sIniDatei)
     End Sub
 
     Private Sub dgvFiles_CellDoubleClick(sender As Object, e As DataGridViewCellEventArgs) Handles dgvFiles.CellDoubleClick
@@ -83,8 +83,8 @@ Public Class frmFileList
                     Dim frmLocationY As Integer = oProfileString_Get("Filelist", "frmLocationY", "30", sKey, sCurrentDirectory, sIniDatei)
                     ' Each nested window opens 30 pixels right and down of the stored position,
                     ' e.g. 30,30 becomes 60,60.
-                    WritePrivateProfileString("Filelist", "frmLocationX", (frmLocationX + 30).ToString, sCurrentDirectory & "Backup.ini")
-                    WritePrivateProfileString("Filelist", "frmLocationY", (frmLocationY + 30).ToString, sCurrentDirectory & "Backup.ini")
+                    WritePrivateProfileString("Filelist", "frmLocationX", (frmLocationX + 30).ToString, sCurrentDirectory & sIniDatei)
+                    WritePrivateProfileString("Filelist", "frmLocationY", (frmLocationY + 30).ToString, sCurrentDirectory & sIniDatei)
                     Dim frmList As New Backup.frmFileList
                     frmList.ShowDialog()
                 Else
