@@ -95,8 +95,8 @@ Public Class frmBackup
         Dim nFrmLocationX As Integer
         Dim nFrmLocationY As Integer
         Dim nSplitterDistance As Integer
-        Dim sDummy As String = ""
-        Dim texte As String = ""
+        Dim sWert As String = ""
+        Dim sEintrag As String = ""
         Dim cSection As String = "Shutdown"
         bError = False
 
@@ -109,7 +109,7 @@ Public Class frmBackup
         End If
 
         ' The text saved at close is "True" or "False" and converts to Boolean here.
-        If oProfileString_Get("Shutdown", "SaveAlle", "True", sDummy, sCurrentDirectory, sIniDatei) Then
+        If oProfileString_Get(cSection, "SaveAlle", "True", sWert, sCurrentDirectory, sIniDatei) Then
             obSaveAlle.Checked = True
             obSaveOnlyChanged.Checked = False
         Else
@@ -117,44 +117,44 @@ Public Class frmBackup
             obSaveOnlyChanged.Checked = True
         End If
 
-        dfZielLaufwerk.Text = oProfileString_Get(cSection, "StandardLW", "", sDummy, sCurrentDirectory, sIniDatei)
+        dfZielLaufwerk.Text = oProfileString_Get(cSection, "StandardLW", "", sWert, sCurrentDirectory, sIniDatei)
 
-        texte = "SelectedPathQuelle"
-        oProfileString_Get(cSection, texte, "", sSelectedPathQuelle, sCurrentDirectory, sIniDatei)
+        sEintrag = "SelectedPathQuelle"
+        oProfileString_Get(cSection, sEintrag, "", sSelectedPathQuelle, sCurrentDirectory, sIniDatei)
         If bError Then Exit Sub
-        texte = "AnzDirs"
-        oProfileString_Get(cSection, texte, "0", sDummy, sCurrentDirectory, sIniDatei)
+        sEintrag = "AnzDirs"
+        oProfileString_Get(cSection, sEintrag, "0", sWert, sCurrentDirectory, sIniDatei)
         If bError Then Exit Sub
         ' nAnzDirs holds the highest index, not the count. AnzDirs=3 gives arrays 0..2; AnzDirs=0
         ' gives -1, empty arrays and no grid rows.
-        nAnzDirs = CInt(sDummy) - 1
+        nAnzDirs = CInt(sWert) - 1
         ReDim sSourceDir(nAnzDirs)
         ReDim sTargetDir(nAnzDirs)
         ReDim bDirSelected(nAnzDirs)
         ReDim sLastCopy(nAnzDirs)
         For i As Integer = 0 To nAnzDirs
-            texte = "DirSelected" & i
-            oProfileString_Get(cSection, texte, "UNBEKANNT", sDummy, sCurrentDirectory, sIniDatei)
+            sEintrag = "DirSelected" & i
+            oProfileString_Get(cSection, sEintrag, "UNBEKANNT", sWert, sCurrentDirectory, sIniDatei)
             If bError Then Exit Sub
             ' Any missing entry of a listed row aborts the load and sets bError, which makes
             ' frmBackup_Load end the program.
-            If sDummy = "UNBEKANNT" Then GoTo EntryNotFound
-            bDirSelected(i) = CBool(sDummy)
+            If sWert = "UNBEKANNT" Then GoTo EntryNotFound
+            bDirSelected(i) = CBool(sWert)
 
-            texte = "SourceDir" & i
-            oProfileString_Get(cSection, texte, "UNBEKANNT", sDummy, sCurrentDirectory, sIniDatei)
+            sEintrag = "SourceDir" & i
+            oProfileString_Get(cSection, sEintrag, "UNBEKANNT", sWert, sCurrentDirectory, sIniDatei)
             If bError Then Exit Sub
-            If sDummy = "UNBEKANNT" Then GoTo EntryNotFound
-            sSourceDir(i) = Trim(sDummy)
+            If sWert = "UNBEKANNT" Then GoTo EntryNotFound
+            sSourceDir(i) = Trim(sWert)
 
-            texte = "TargetDir" & i
-            oProfileString_Get(cSection, texte, "UNBEKANNT", sDummy, sCurrentDirectory, sIniDatei)
+            sEintrag = "TargetDir" & i
+            oProfileString_Get(cSection, sEintrag, "UNBEKANNT", sWert, sCurrentDirectory, sIniDatei)
             If bError Then Exit Sub
-            If sDummy = "UNBEKANNT" Then GoTo EntryNotFound
-            sTargetDir(i) = Trim(sDummy)
+            If sWert = "UNBEKANNT" Then GoTo EntryNotFound
+            sTargetDir(i) = Trim(sWert)
 
-            texte = "LastCopy" & i
-            oProfileString_Get(cSection, texte, "UNBEKANNT", sLastCopy(i), sCurrentDirectory, sIniDatei)
+            sEintrag = "LastCopy" & i
+            oProfileString_Get(cSection, sEintrag, "UNBEKANNT", sLastCopy(i), sCurrentDirectory, sIniDatei)
             If bError Then Exit Sub
             ' A missing LastCopy is not an error; empty means the folder was never copied.
             If sLastCopy(i) = "UNBEKANNT" Then sLastCopy(i) = ""
@@ -165,28 +165,28 @@ Public Class frmBackup
         Next i
 
 
-        texte = "frmBreite"
-        nFrmBreite = CInt(oProfileString_Get(cSection, texte, "950", sDummy, sCurrentDirectory, sIniDatei))
+        sEintrag = "frmBreite"
+        nFrmBreite = CInt(oProfileString_Get(cSection, sEintrag, "950", sWert, sCurrentDirectory, sIniDatei))
         ' Sizes below the minimum fall back to the defaults so the form cannot open too small to
         ' use.
         If nFrmBreite < 200 Then nFrmBreite = 950
 
-        texte = "frmHoehe"
-        nFrmHoehe = CInt(oProfileString_Get(cSection, texte, "600", sDummy, sCurrentDirectory, sIniDatei))
+        sEintrag = "frmHoehe"
+        nFrmHoehe = CInt(oProfileString_Get(cSection, sEintrag, "600", sWert, sCurrentDirectory, sIniDatei))
         If nFrmHoehe < 50 Then nFrmHoehe = 600
 
-        texte = "frmLocationX"
-        nFrmLocationX = CInt(oProfileString_Get(cSection, texte, "30", sDummy, sCurrentDirectory, sIniDatei))
+        sEintrag = "frmLocationX"
+        nFrmLocationX = CInt(oProfileString_Get(cSection, sEintrag, "30", sWert, sCurrentDirectory, sIniDatei))
         ' Windows reports -32000 for a window closed while minimized; without this the form would
         ' reopen off-screen.
         If nFrmLocationX = -32000 Then nFrmLocationX = 30
 
-        texte = "frmLocationY"
-        nFrmLocationY = CInt(oProfileString_Get(cSection, texte, "30", sDummy, sCurrentDirectory, sIniDatei))
+        sEintrag = "frmLocationY"
+        nFrmLocationY = CInt(oProfileString_Get(cSection, sEintrag, "30", sWert, sCurrentDirectory, sIniDatei))
         If nFrmLocationY = -32000 Then nFrmLocationY = 30
 
-        texte = "SplitterDistance"
-        nSplitterDistance = CInt(oProfileString_Get(cSection, texte, "333", sDummy, sCurrentDirectory, sIniDatei))
+        sEintrag = "SplitterDistance"
+        nSplitterDistance = CInt(oProfileString_Get(cSection, sEintrag, "333", sWert, sCurrentDirectory, sIniDatei))
 
         Me.Width = nFrmBreite
         Me.Height = nFrmHoehe
@@ -195,7 +195,7 @@ Public Class frmBackup
 
         Exit Sub
 EntryNotFound:
-        MsgBox("The entry " & vbCrLf & vbCrLf & texte & vbCrLf & vbCrLf & _
+        MsgBox("The entry " & vbCrLf & vbCrLf & sEintrag & vbCrLf & vbCrLf & _
          " was Not Found in " & sCurrentDirectory & sIniDatei, MsgBoxStyle.Critical, "Backup - Error reading Initializations File")
         bError = True
         Exit Sub
@@ -203,11 +203,11 @@ EntryNotFound:
 
     Private Sub dfZielLaufwerk_MouseUp(sender As Object, e As MouseEventArgs) Handles dfZielLaufwerk.MouseUp
         If e.Button = MouseButtons.Right Then
-            Dim sDummy As String = ""
+            Dim sWert As String = ""
             ' The dialog starts at the saved StandardLW, not at the text currently in the field.
-            sDummy = oProfileString_Get("Shutdown", "StandardLW", "", sDummy, sCurrentDirectory, sIniDatei)
+            sWert = oProfileString_Get("Shutdown", "StandardLW", "", sWert, sCurrentDirectory, sIniDatei)
 
-            FolderBrowserDialog1.SelectedPath = sDummy
+            FolderBrowserDialog1.SelectedPath = sWert
             FolderBrowserDialog1.Description = "Ziellaufwerk und Startordner ändern"
             If FolderBrowserDialog1.ShowDialog = DialogResult.OK Then
                 ' Mono puts its working directory before the drive and "/" after it ("/home/x/e:\/Sich");
