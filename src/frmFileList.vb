@@ -44,12 +44,12 @@ Public Class frmFileList
                 dgvFiles.Rows.Add(row)
             Next
             dgvFiles.CurrentCell = Nothing
-            Dim sKey As String = ""
+            Dim sWert As String = ""
             ' The stored text is converted to Integer implicitly; a non-numeric value throws and
             ' ends in the message below.
-            Me.Width = oProfileString_Get("Filelist", "frmBreite", "500", sKey, sCurrentDirectory, sIniDatei)
-            Me.Height = oProfileString_Get("Filelist", "frmHoehe", "600", sKey, sCurrentDirectory, sIniDatei)
-            Me.Location = New Point(oProfileString_Get("Filelist", "frmLocationX", "30", sKey, sCurrentDirectory, sIniDatei), oProfileString_Get("Filelist", "frmLocationY", "30", sKey, sCurrentDirectory, sIniDatei))
+            Me.Width = oProfileString_Get("Filelist", "frmBreite", "500", sWert, sCurrentDirectory, sIniDatei)
+            Me.Height = oProfileString_Get("Filelist", "frmHoehe", "600", sWert, sCurrentDirectory, sIniDatei)
+            Me.Location = New Point(oProfileString_Get("Filelist", "frmLocationX", "30", sWert, sCurrentDirectory, sIniDatei), oProfileString_Get("Filelist", "frmLocationY", "30", sWert, sCurrentDirectory, sIniDatei))
             Me.ToolStripStatusLabel1.Text = "Doppelklick auf einen Ordner- oder Dateiname zeigt den Inhalt"
         Catch except As System.Exception
             MsgBox(except.Message)
@@ -78,9 +78,9 @@ Public Class frmFileList
                 ' Folder rows hold the full path and file rows only the name, so ":\" tells a
                 ' folder from a file.
                 If InStr(sFileListDir, ":\") > 0 Then
-                    Dim sKey As String = ""
-                    Dim frmLocationX As Integer = oProfileString_Get("Filelist", "frmLocationX", "30", sKey, sCurrentDirectory, sIniDatei)
-                    Dim frmLocationY As Integer = oProfileString_Get("Filelist", "frmLocationY", "30", sKey, sCurrentDirectory, sIniDatei)
+                    Dim sWert As String = ""
+                    Dim frmLocationX As Integer = oProfileString_Get("Filelist", "frmLocationX", "30", sWert, sCurrentDirectory, sIniDatei)
+                    Dim frmLocationY As Integer = oProfileString_Get("Filelist", "frmLocationY", "30", sWert, sCurrentDirectory, sIniDatei)
                     ' Each nested window opens 30 pixels right and down of the stored position,
                     ' e.g. 30,30 becomes 60,60.
                     WritePrivateProfileString("Filelist", "frmLocationX", (frmLocationX + 30).ToString, sCurrentDirectory & sIniDatei)
