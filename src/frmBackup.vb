@@ -808,7 +808,7 @@ Ende:
     ''' the next row, Cancel stops checking.
     ''' </summary>
     Private Sub BevorBackup_Check()
-        Dim dummy As Boolean()
+        Dim bZielLwStatus As Boolean()
         Try
             bError = False
             For i = 0 To dgvDir.RowCount - 1
@@ -825,15 +825,15 @@ Ende:
                     ' The first three characters give the drive root in the form DriveInfo.Name
                     ' uses, e.g. "e:\" from "E:\Sich\". A target shorter than three characters
                     ' throws, and the catch sets bError.
-                    dummy = bZielLwIsReady(LCase(dgvDir(2, i).Value.ToString.Substring(0, 3)))
-                    If dummy(0) = False Then
+                    bZielLwStatus = bZielLwIsReady(LCase(dgvDir(2, i).Value.ToString.Substring(0, 3)))
+                    If bZielLwStatus(0) = False Then
                         bError = True
                         dgvDir.Rows(i).Cells(2).Style.BackColor = Color.Red
                         If (MsgBox("Das Ziellaufwerk " & dgvDir(2, i).Value.ToString.Substring(0, 3) & " ist nicht vorhanden!", MsgBoxStyle.OkCancel Or MsgBoxStyle.Question, "Backup - Information") = vbCancel) Then
                             Exit Sub
                         End If
                     Else
-                        If dummy(1) = False Then
+                        If bZielLwStatus(1) = False Then
                             bError = True
                             dgvDir.Rows(i).Cells(2).Style.BackColor = Color.Red
                             If (MsgBox("Das Ziellaufwerk " & dgvDir(2, i).Value.ToString.Substring(0, 3) & " ist nicht bereit!", MsgBoxStyle.OkCancel Or MsgBoxStyle.Question, "Backup - Information") = vbCancel) Then
