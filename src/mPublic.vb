@@ -23,7 +23,7 @@ Module mPublic
         Dim SOutString As String ' Output string
         Dim ISplitStringPos As Short ' Position of the "=" delimiter
         Dim IFound As Boolean ' Indicates if desired value is found
-        Dim SReadIn2 As String
+        Dim SSectionName As String
 
         On Error GoTo oProfileString_GetMsg
 
@@ -45,8 +45,8 @@ Module mPublic
             If Not SReadIn = "" Then
                 If Not SReadIn.Substring(0, 1) = ";" Then   ' Not a comment line
                     If SReadIn.Substring(0, 1) = "[" Then   ' Section marker
-                        SReadIn2 = SReadIn.Substring(1, SReadIn.Length - 2)
-                        If SReadIn2 = sAbschnitt Then
+                        SSectionName = SReadIn.Substring(1, SReadIn.Length - 2)
+                        If SSectionName = sAbschnitt Then
                             Do While (objInput.Peek > -1)
                                 SReadIn = objInput.ReadLine
                                 ' A blank line ends the section, so entries after it are never
@@ -79,7 +79,7 @@ Module mPublic
                             If IFound = True Then
                                 Exit Do
                             End If
-                        End If ' SReadIn2
+                        End If ' SSectionName
                     End If ' [ = section marker
                 End If
             End If
