@@ -269,7 +269,7 @@ EntryNotFound:
     End Sub
 
     Private Sub pbDelete_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles pbDelete.MouseUp
-        Dim nReply As DialogResult
+        Dim nReply As Integer
 
         If dgvDir.CurrentCell Is Nothing Then
             Exit Sub
@@ -279,7 +279,7 @@ EntryNotFound:
         If dgvDir.CurrentRow.IsNewRow = True Then Exit Sub
 
         If e.Button = MouseButtons.Right Then
-            nReply = CInt(MsgBox("Alle Einträge werden unwiderruflich gelöscht!", MsgBoxStyle.OkCancel Or MsgBoxStyle.Critical Or MsgBoxStyle.Question, "Backup - Löschen bestätigen"))
+            nReply = MsgBox("Alle Einträge werden unwiderruflich gelöscht!", MsgBoxStyle.OkCancel Or MsgBoxStyle.Critical Or MsgBoxStyle.Question, "Backup - Löschen bestätigen")
 
             If nReply = vbCancel Then
                 Exit Sub
@@ -496,9 +496,6 @@ Ende:
     ''' it before the next row.
     ''' </summary>
     Private Sub SubDirsCheck(ByVal sQuellOrdner As String, ByVal dtLastCopy As Date, ByVal i As Integer)
-        Dim ObjectWarning As Image = ImageList1.Images("ausrufezeichen.jpg")
-        Dim ObjectOk As Object = ImageList1.Images("ok.jpg")
-
         Dim SubDirs As String() = System.IO.Directory.GetDirectories(sQuellOrdner)
 
         If SubDirs.Length = 0 Then
